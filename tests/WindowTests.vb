@@ -1,0 +1,106 @@
+Imports LMHypKernelWrp9
+Imports LMWebCreatorKernelRes9
+
+Public Class WindowTests
+
+    Private Function Members(ByVal group As OBJGrp) As String()
+        Dim names() As String = Nothing
+        group.m_objectwrp.GroupGetListObjects(names)
+        Return If(names, New String() {})
+    End Function
+
+    ''' <summary>The properties dialog, once it has filled itself on activation.</summary>
+    Private Function Filled(ByVal f As Form) As Boolean
+        Return TypeOf f Is FormGroup AndAlso UI.Find(Of TextBox)(f, "txtName").Text <> ""
+    End Function
+
+    <Fact>
+    Public Sub DialogOkWritesNameVisibilityAndMembers()
+        Dim group As OBJGrp = Nothing
+        Page.Build(group, "Free1", "Mem1=Group1", "Other1=G2")
+        Dim free() As String = Nothing, all() As String = Nothing
+        UI.Failure = Nothing
+        UI.OnForm(AddressOf Filled,
+            Sub(f)
+                Dim list As LMCheckedListBox = UI.Find(Of LMCheckedListBox)(f, "lbElements")
+                free = UI.Rows(list)
+                UI.Find(Of RadioButton)(f, "RadioShowAll").Checked = True
+                all = UI.Rows(list)
+                UI.Find(Of TextBox)(f, "txtName").Text = "Team"
+                f.ValidateChildren()
+                UI.Find(Of CheckBox)(f, "chkDisplayAppear").Checked = True
+                list.SetItemChecked(UI.Row(list, "Other1  (G2)"), True)
+                list.SetItemChecked(UI.Row(list, "Mem1"), False)
+                UI.Answer("Warning", "Yes")
+                UI.Find(Of Button)(f, "ButOk").PerformClick()
+            End Sub)
+
+        Assert.True(group.Modify())
+        Assert.Null(UI.Failure)
+        Assert.Equal({"Mem1", "Free1"}, free)
+        Assert.Equal({"Other1  (G2)", "Mem1", "Free1"}, all)
+        Assert.Equal("Team", group.ObjectName)
+        Assert.True(group.m_objectwrp.IsInitialyVisible)
+        Assert.Equal({"Other1"}, Members(group))
+    End Sub
+
+    <Fact>
+    Public Sub DialogRefusesBadNamesAndNoOrCancelWriteNoMembers()
+        Dim group As OBJGrp = Nothing
+        Page.Build(group, "Free1", "Mem1=Group1", "Other1=G2")
+        Dim errors As New List(Of String), refused As New List(Of Boolean), stayedOpen As Boolean
+        UI.Failure = Nothing
+        UI.OnForm(AddressOf Filled,
+            Sub(f)
+                Dim name As TextBox = UI.Find(Of TextBox)(f, "txtName")
+                For Each bad As String In {"", "1st", "Free1", "Page"}
+                    UI.Answer("Error", "OK", errors)
+                    name.Text = bad
+                    refused.Add(Not f.ValidateChildren() AndAlso group.ObjectName = "Group1")
+                Next
+                name.Text = "Good_1"
+                refused.Add(Not f.ValidateChildren())
+                UI.Find(Of RadioButton)(f, "RadioShowAll").Checked = True
+                Dim list As LMCheckedListBox = UI.Find(Of LMCheckedListBox)(f, "lbElements")
+                list.SetItemChecked(UI.Row(list, "Other1  (G2)"), True)
+                UI.Answer("Warning", "No")
+                UI.Find(Of Button)(f, "ButOk").PerformClick()
+                stayedOpen = f.Visible AndAlso f.DialogResult = DialogResult.None
+                UI.Find(Of Button)(f, "ButCancel").PerformClick()
+            End Sub)
+
+        Assert.False(group.Modify())
+        Assert.Null(UI.Failure)
+        Assert.Equal({"Error", "Error", "Error", "Error"}, errors)
+        Assert.Equal({True, True, True, True, False}, refused)
+        Assert.Equal("Good_1", group.ObjectName)
+        Assert.True(stayedOpen)
+        Assert.Equal({"Mem1"}, Members(group))
+    End Sub
+
+    <Fact>
+    Public Sub TabWritesEachUserChangeAfterAnUndoStep()
+        Dim group As OBJGrp = Nothing
+        Dim kernel As CLMKernel = Page.Build(group, "Free1", "Mem1=Group1", "Other1=G2")
+        Dim host As New Form, tabs As New TabControl With {.Dock = DockStyle.Fill}, sheet As New TabPage
+        tabs.TabPages.Add(sheet)
+        host.Controls.Add(tabs)
+        group.ShowTabElement(sheet)
+        host.Show()
+        Application.DoEvents()
+        Dim list As LMCheckedListBox = UI.Find(Of LMCheckedListBox)(sheet, "lbElements")
+        Assert.Equal({"Mem1", "Free1"}, UI.Rows(list))
+        Assert.Empty(kernel.UndoSteps)
+
+        list.SetItemCheckState(UI.Row(list, "Free1"), CheckState.Checked)
+        Application.DoEvents()
+        Assert.Equal({"modify Group1"}, kernel.UndoSteps)
+        Assert.Equal({"Free1", "Mem1"}, Members(group))
+
+        UI.Find(Of CheckBox)(sheet, "chkDisplayAppear").Checked = True
+        Assert.Equal(2, kernel.UndoSteps.Count)
+        Assert.True(group.m_objectwrp.IsInitialyVisible)
+        host.Dispose()
+    End Sub
+
+End Class
