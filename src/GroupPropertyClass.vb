@@ -96,4 +96,19 @@ Public Class GroupPropertyClass
             Return MyBase.Event_Action
         End Get
     End Property
+    ''' <summary>
+    ''' The group's elements, picked in UCGroup through CElementsEditor. UCGroup writes the members
+    ''' itself, so the value the editor returns changes nothing.
+    ''' </summary>
+    <Editor(GetType(CElementsEditor), GetType(System.Drawing.Design.UITypeEditor))> _
+    Public Property Elements() As String
+        Get
+            Dim names() As String = Nothing
+            m_object.GroupGetListObjects(names)
+            If names Is Nothing Then Return ""
+            Return String.Join(", ", names)
+        End Get
+        Set(ByVal value As String)
+        End Set
+    End Property
 End Class

@@ -278,7 +278,7 @@ Public Class TabGroup
                 m_ListSelectedNames(i) = s
             Next
 
-            If blnWarnGroup = True Then
+            If blnWarnGroup = True And warnOtherGroup Then
                 Select Case MsgBox(m_ResMan.GetString("RES_OBJ_FROM_OTHER_GROUP"), MsgBoxStyle.Exclamation Or MsgBoxStyle.YesNo, m_ResMan.GetString("RES_WARNING"))
                     Case MsgBoxResult.No
                         ' m_ListSelectedNames already holds the new selection here. Returning

@@ -13,7 +13,7 @@ Public Module UI
         Next
     End Sub
 
-    Public Sub OnForm(ByVal fits As Func(Of Form, Boolean), ByVal act As Action(Of Form))
+    Public Function OnForm(ByVal fits As Func(Of Form, Boolean), ByVal act As Action(Of Form)) As Timer
         Dim timer As New Timer With {.Interval = 50}
         Dim ticks As Integer = 0
         AddHandler timer.Tick,
@@ -33,15 +33,16 @@ Public Module UI
                 End Try
             End Sub
         timer.Start()
-    End Sub
+        Return timer
+    End Function
 
     ''' <summary>Answers the next message box with that caption by pressing the button.</summary>
-    Public Sub Answer(ByVal caption As String, ByVal button As String, Optional ByVal answered As List(Of String) = Nothing)
-        OnForm(Function(f) f.Text = caption, Sub(f)
+    Public Function Answer(ByVal caption As String, ByVal button As String, Optional ByVal answered As List(Of String) = Nothing) As Timer
+        Return OnForm(Function(f) f.Text = caption, Sub(f)
                                                  If answered IsNot Nothing Then answered.Add(caption)
                                                  Find(Of Button)(f, button).PerformClick()
                                              End Sub)
-    End Sub
+    End Function
 
     ''' <summary>The control with that name, or for a button that text.</summary>
     Public Function Find(Of T As Control)(ByVal parent As Control, ByVal name As String) As T
