@@ -41,12 +41,6 @@ Public Class GridTests
         Return {item.Label}.Concat(item.GridItems.Cast(Of GridItem).SelectMany(AddressOf Labels))
     End Function
 
-    Private Function Members(ByVal group As OBJGrp) As String()
-        Dim names() As String = Nothing
-        group.m_objectwrp.GroupGetListObjects(names)
-        Return names
-    End Function
-
     <Fact>
     Public Sub GridHidesBasePropertiesAndPicksMembers()
         Dim group As OBJGrp = Nothing
@@ -78,7 +72,7 @@ Public Class GridTests
                           UI.Find(Of Button)(f, "ButCancel").PerformClick()
                       End Sub
         editor.EditValue(editing, editing, props.Elements)
-        Assert.Equal({"Mem1"}, Members(group))
+        Assert.Equal({"Mem1"}, Page.Members(group))
         editing.Act = Sub(f)
                           Dim list As LMCheckedListBox = UI.Find(Of LMCheckedListBox)(f, "lbElements")
                           list.SetItemChecked(UI.Row(list, "Free1"), True)
@@ -87,7 +81,7 @@ Public Class GridTests
                       End Sub
         props.Elements = editor.EditValue(editing, editing, props.Elements)
         Assert.Null(UI.Failure)
-        Assert.Equal({"Free1"}, Members(group))
+        Assert.Equal({"Free1"}, Page.Members(group))
         Assert.Equal("Free1", props.Elements)
         Assert.Equal({"mark"}, kernel.UndoSteps)
         host.Dispose()
@@ -97,11 +91,7 @@ Public Class GridTests
     Public Sub TabSwitchesViewsWithoutAskingAndKeepsTheTicks()
         Dim group As OBJGrp = Nothing
         Page.Build(group, "Free1", "Mem1=Group1", "Other1=G2")
-        Dim host As New Form, tabs As New TabControl With {.Dock = DockStyle.Fill}, sheet As New TabPage
-        tabs.TabPages.Add(sheet)
-        host.Controls.Add(tabs)
-        group.ShowTabElement(sheet)
-        host.Show()
+        Dim sheet As TabPage = Page.ShowTab(group)
         Dim list As LMCheckedListBox = UI.Find(Of LMCheckedListBox)(sheet, "lbElements")
         UI.Find(Of RadioButton)(sheet, "RadioShowAll").Checked = True
         Dim asked As New List(Of String)
@@ -115,7 +105,7 @@ Public Class GridTests
         answering.Dispose()
         Assert.Equal({"Warning"}, asked)
         Assert.Equal({"Other1", "Mem1"}, Enumerable.Range(0, list.CheckedItemsCount).Select(Function(i) list.GetCheckedItem(i)))
-        host.Dispose()
+        sheet.FindForm().Dispose()
     End Sub
 
 End Class

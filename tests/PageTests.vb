@@ -26,6 +26,23 @@ Public Module Page
         group.Init(grpobj)
         Return kernel
     End Function
+
+    Public Function Members(ByVal group As OBJGrp) As String()
+        Dim names() As String = Nothing
+        group.m_objectwrp.GroupGetListObjects(names)
+        Return names
+    End Function
+
+    ''' <summary>Shows the group's tab in a window, as the host's object tab does.</summary>
+    Public Function ShowTab(ByVal group As OBJGrp) As TabPage
+        Dim host As New Form, tabs As New TabControl With {.Dock = DockStyle.Fill}, sheet As New TabPage
+        tabs.TabPages.Add(sheet)
+        host.Controls.Add(tabs)
+        group.ShowTabElement(sheet)
+        host.Show()
+        Application.DoEvents()
+        Return sheet
+    End Function
 End Module
 
 Public Class PageTests

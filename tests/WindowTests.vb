@@ -3,12 +3,6 @@ Imports LMWebCreatorKernelRes9
 
 Public Class WindowTests
 
-    Private Function Members(ByVal group As OBJGrp) As String()
-        Dim names() As String = Nothing
-        group.m_objectwrp.GroupGetListObjects(names)
-        Return If(names, New String() {})
-    End Function
-
     ''' <summary>The properties dialog, once it has filled itself on activation.</summary>
     Private Function Filled(ByVal f As Form) As Boolean
         Return TypeOf f Is FormGroup AndAlso UI.Find(Of TextBox)(f, "txtName").Text <> ""
@@ -41,7 +35,7 @@ Public Class WindowTests
         Assert.Equal({"Other1  (G2)", "Mem1", "Free1"}, all)
         Assert.Equal("Team", group.ObjectName)
         Assert.True(group.m_objectwrp.IsInitialyVisible)
-        Assert.Equal({"Other1"}, Members(group))
+        Assert.Equal({"Other1"}, Page.Members(group))
     End Sub
 
     <Fact>
@@ -75,19 +69,14 @@ Public Class WindowTests
         Assert.Equal({True, True, True, True, False}, refused)
         Assert.Equal("Good_1", group.ObjectName)
         Assert.True(stayedOpen)
-        Assert.Equal({"Mem1"}, Members(group))
+        Assert.Equal({"Mem1"}, Page.Members(group))
     End Sub
 
     <Fact>
     Public Sub TabWritesEachUserChangeAfterAnUndoStep()
         Dim group As OBJGrp = Nothing
         Dim kernel As CLMKernel = Page.Build(group, "Free1", "Mem1=Group1", "Other1=G2")
-        Dim host As New Form, tabs As New TabControl With {.Dock = DockStyle.Fill}, sheet As New TabPage
-        tabs.TabPages.Add(sheet)
-        host.Controls.Add(tabs)
-        group.ShowTabElement(sheet)
-        host.Show()
-        Application.DoEvents()
+        Dim sheet As TabPage = Page.ShowTab(group)
         Dim list As LMCheckedListBox = UI.Find(Of LMCheckedListBox)(sheet, "lbElements")
         Assert.Equal({"Mem1", "Free1"}, UI.Rows(list))
         Assert.Empty(kernel.UndoSteps)
@@ -95,12 +84,12 @@ Public Class WindowTests
         list.SetItemCheckState(UI.Row(list, "Free1"), CheckState.Checked)
         Application.DoEvents()
         Assert.Equal({"modify Group1"}, kernel.UndoSteps)
-        Assert.Equal({"Free1", "Mem1"}, Members(group))
+        Assert.Equal({"Free1", "Mem1"}, Page.Members(group))
 
         UI.Find(Of CheckBox)(sheet, "chkDisplayAppear").Checked = True
         Assert.Equal(2, kernel.UndoSteps.Count)
         Assert.True(group.m_objectwrp.IsInitialyVisible)
-        host.Dispose()
+        sheet.FindForm().Dispose()
     End Sub
 
 End Class
