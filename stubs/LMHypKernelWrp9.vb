@@ -6,7 +6,6 @@ Namespace LMHypKernelWrp9
         Private m_objects As New List(Of CLMObject)
         ''' <summary>The undo steps recorded so far, newest last.</summary>
         Public UndoSteps As New List(Of String)
-        Public Language As String = "en-US"
 
         Public Sub New()
             AddObject("Page")
@@ -45,7 +44,7 @@ Namespace LMHypKernelWrp9
         End Function
 
         Public Sub GetAppliactionLanguage(ByRef lang As String)
-            lang = Language
+            lang = "en-US"
         End Sub
 
         Public Sub GetDefaultPosition(ByRef x As Long, ByRef y As Long, ByVal w As Integer, ByVal h As Integer)
