@@ -3,7 +3,7 @@
 Namespace LMHypKernelWrp9
 
     Public Class CLMKernel
-        Private m_objects As New List(Of CLMObject)
+        Friend Objects As New List(Of CLMObject)
         ''' <summary>The undo steps recorded so far, newest last.</summary>
         Public UndoSteps As New List(Of String)
 
@@ -14,33 +14,27 @@ Namespace LMHypKernelWrp9
         ''' <summary>Puts a new object on the page; the host's way of creating one.</summary>
         Public Function AddObject(ByVal name As String) As CLMObject
             Dim obj As New CLMObject(Me, name)
-            m_objects.Add(obj)
+            Objects.Add(obj)
             Return obj
         End Function
 
-        Friend ReadOnly Property Objects() As List(Of CLMObject)
-            Get
-                Return m_objects
-            End Get
-        End Property
-
         Public Sub GetListObjectName(ByRef names() As String)
-            names = m_objects.Select(Function(o) o.objectname).ToArray()
+            names = Objects.Select(Function(o) o.objectname).ToArray()
         End Sub
 
         Public Sub GetListObjectNameFull(ByRef names() As String, ByRef ids() As Integer, ByRef types() As Integer, ByRef hbitmaps() As Integer, ByVal w As Integer, ByVal h As Integer)
             GetListObjectName(names)
-            ids = Enumerable.Range(0, m_objects.Count).ToArray()
-            types = New Integer(m_objects.Count - 1) {}
-            hbitmaps = New Integer(m_objects.Count - 1) {}
+            ids = Enumerable.Range(0, Objects.Count).ToArray()
+            types = New Integer(Objects.Count - 1) {}
+            hbitmaps = New Integer(Objects.Count - 1) {}
         End Sub
 
         Public Sub GetObjectFromName(ByVal name As String, ByRef obj As CLMObject)
-            obj = m_objects.Find(Function(o) o.objectname = name)
+            obj = Objects.Find(Function(o) o.objectname = name)
         End Sub
 
         Public Function IsObjectNameExist(ByVal name As String) As Boolean
-            Return m_objects.Exists(Function(o) o.objectname = name)
+            Return Objects.Exists(Function(o) o.objectname = name)
         End Function
 
         Public Sub GetAppliactionLanguage(ByRef lang As String)
