@@ -23,6 +23,7 @@ Public Module UI
                 If ticks > 200 Then
                     timer.Dispose()
                     Fail(New TimeoutException("no window fitted (is a window manager running?)"))
+                    Exit Sub
                 End If
                 If f Is Nothing OrElse Not fits(f) Then Exit Sub
                 timer.Dispose()
