@@ -31,6 +31,7 @@ Public Class CElementsEditor
         ' The list is positioned before it is shown, so it opens next to the property grid.
         pos.Position(propertyClass.m_propertygrid, listbox)
         service.ShowDialog(listbox)
+        listbox.Dispose()
 
         Return "banane"
     End Function

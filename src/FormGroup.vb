@@ -48,14 +48,12 @@ Public Class FormGroup
 
     Private Sub ButOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButOk.Click
 
-        ' Written before the member check, so it is kept even if the user answers No.
-        m_objwrp.IsInitialyVisible = chkDisplayAppear.Checked
-
         ' if can not save given wf name do not quit (e.g. in case of already existing name)
         If Not SaveObjectList(True) Then
             Exit Sub
         End If
 
+        m_objwrp.IsInitialyVisible = chkDisplayAppear.Checked
         m_objwrp.GroupSetListObjects(m_ListSelectedNames)
 
         Me.DialogResult = DialogResult.OK
@@ -166,7 +164,7 @@ Public Class FormGroup
         ElseIf Not vbh.IsObjectNameValid(m_kernel, txtName.Text) Then
             MsgBox(m_ResMan.GetString("RES_BAD_JAVASCRIPT_NAME"), MsgBoxStyle.Exclamation, m_ResMan.GetString("RES_ERROR"))
             e.Cancel = True
-        ElseIf m_kernel.IsObjectNameExist(txtName.Text) = -1 Or txtName.Text = "Page" Then
+        ElseIf txtName.Text <> m_objwrp.objectname And (m_kernel.IsObjectNameExist(txtName.Text) = -1 Or txtName.Text = "Page") Then
             MsgBox(m_ResMan.GetString("RES_BAD_NAME_EXISTS"), MsgBoxStyle.Exclamation, m_ResMan.GetString("RES_ERROR"))
             e.Cancel = True
         Else
@@ -230,7 +228,7 @@ Public Class FormGroup
             If Not mObjWrap Is Nothing Then info = mObjWrap.Info
 
             ' Groups are never offered as members.
-            If Not mObjWrap.IsGroup Then
+            If Not mObjWrap Is Nothing AndAlso Not mObjWrap.IsGroup Then
 
                 If mObjWrap.GroupName = "" Then
                     lbElements.Add(objliste(idx), info, False, m_hbitmaps(idx))
@@ -276,10 +274,9 @@ Public Class FormGroup
             Me.DialogResult = DialogResult.Cancel
             Return True
         ElseIf keyData = Keys.Enter Then
-            ' Moving focus first raises txtName's Validating, so a typed name is checked before
-            ' the OK logic.
-            ButOk.Focus()
-            ButOk_Click(Nothing, Nothing)
+            ' Moving focus first raises txtName's Validating; a refused name keeps the focus, and
+            ' the OK logic runs only once the focus has moved.
+            If ButOk.Focus() Then ButOk_Click(Nothing, Nothing)
             Return True
         Else
             Return MyBase.ProcessDialogKey(keyData)

@@ -33,13 +33,13 @@ Public Class GroupPropertyClass
     <Browsable(False )> _
     Public Overloads ReadOnly Property X() As Integer
         Get
-            Return MyBase.Width
+            Return MyBase.X
         End Get
     End Property
     <Browsable(False )> _
     Public Overloads ReadOnly Property Y() As Integer
         Get
-            Return MyBase.Height
+            Return MyBase.Y
         End Get
     End Property
     <Browsable(False )> _

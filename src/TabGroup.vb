@@ -95,7 +95,7 @@ Public Class TabGroup
         ElseIf vbregwrp.IsObjectNameValid(m_kernel, txtName.Text) = False Then
             MsgBox(m_ResMan.GetString("RES_BAD_JAVASCRIPT_NAME"), MsgBoxStyle.Exclamation, m_ResMan.GetString("RES_ERROR"))
             e.Cancel = True
-        ElseIf m_kernel.IsObjectNameExist(txtName.Text) = True Or txtName.Text = "Page" Then
+        ElseIf txtName.Text <> m_objwrp.objectname And (m_kernel.IsObjectNameExist(txtName.Text) = True Or txtName.Text = "Page") Then
             MsgBox(m_ResMan.GetString("RES_BAD_NAME_EXISTS"), MsgBoxStyle.Exclamation, m_ResMan.GetString("RES_ERROR"))
             e.Cancel = True
         Else
@@ -175,7 +175,7 @@ Public Class TabGroup
                 objstr = obj.Info
             End If
 
-            If obj.IsGroup = False Then
+            If Not obj Is Nothing AndAlso obj.IsGroup = False Then
                 If obj.GroupName = "" Then
                     lbElements.Add(objectnames(j), objstr, False, m_hbitmaps(j))
                 ElseIf obj.GroupName = m_group.ObjectName Then
@@ -250,9 +250,15 @@ Public Class TabGroup
             Exit Sub
         End If
 
-        m_kernel.PushUndoModifyObject(m_objwrp, False)
-
-        If SaveObjectList(True) Then m_objwrp.GroupSetListObjects(m_ListSelectedNames)
+        If SaveObjectList(True) Then
+            m_kernel.PushUndoModifyObject(m_objwrp, False)
+            m_objwrp.GroupSetListObjects(m_ListSelectedNames)
+        Else
+            ' On No, the members stay as stored and the rejected tick is cleared.
+            m_objwrp.GroupGetListObjects(m_ListSelectedNames)
+            RefreshElementList(RadioShowAll.Checked)
+            SelectItemsFromList(m_ListSelectedNames)
+        End If
 
     End Sub
 
@@ -281,8 +287,8 @@ Public Class TabGroup
             If blnWarnGroup = True And warnOtherGroup Then
                 Select Case MsgBox(m_ResMan.GetString("RES_OBJ_FROM_OTHER_GROUP"), MsgBoxStyle.Exclamation Or MsgBoxStyle.YesNo, m_ResMan.GetString("RES_WARNING"))
                     Case MsgBoxResult.No
-                        ' m_ListSelectedNames already holds the new selection here. Returning
-                        ' False only stops ElementsCheckChanged from storing it on the object.
+                        ' m_ListSelectedNames already holds the new selection here;
+                        ' ElementsCheckChanged reads the stored members back.
                         SaveObjectList = (False) : Exit Function
                 End Select
             End If

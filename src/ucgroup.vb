@@ -113,7 +113,7 @@ Public Class UCGroup
             m_kernel.GetObjectFromName(names(i), sobj)
             If Not IsNothing(sobj) Then info = sobj.Info
             ' Groups themselves are never offered as members.
-            If Not sobj.IsGroup Then
+            If Not IsNothing(sobj) AndAlso Not sobj.IsGroup Then
                 If sobj.GroupName = "" Then
                     lbElements.Add(names(i), info, False, m_hbitmaps(i))
                 ElseIf sobj.GroupName = m_group.ObjectName Then

@@ -17,6 +17,8 @@ Namespace LMWebCreatorKernelRes9
         End Sub
 
         Public Property Maximize() As Boolean
+        Public Property X() As Integer
+        Public Property Y() As Integer
         Public Property Width() As Integer
         Public Property Height() As Integer
         Public Property Delai_App() As String = ""

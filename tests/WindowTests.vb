@@ -47,11 +47,18 @@ Public Class WindowTests
         UI.OnForm(AddressOf Filled,
             Sub(f)
                 Dim name As TextBox = UI.Find(Of TextBox)(f, "txtName")
+                Dim answering As Timer = UI.Answer("Error", "OK", errors)
+                refused.Add(Not f.ValidateChildren())
+                answering.Dispose()
                 For Each bad As String In {"", "1st", "Free1", "Page"}
                     UI.Answer("Error", "OK", errors)
                     name.Text = bad
                     refused.Add(Not f.ValidateChildren() AndAlso group.ObjectName = "Group1")
                 Next
+                UI.Answer("Error", "OK", errors)
+                name.Focus()
+                name.PreProcessMessage(Message.Create(name.Handle, &H100, New IntPtr(Keys.Enter), IntPtr.Zero))
+                refused.Add(f.Visible AndAlso f.DialogResult = DialogResult.None)
                 name.Text = "Good_1"
                 refused.Add(Not f.ValidateChildren())
                 UI.Find(Of RadioButton)(f, "RadioShowAll").Checked = True
@@ -65,8 +72,8 @@ Public Class WindowTests
 
         Assert.False(group.Modify())
         Assert.Null(UI.Failure)
-        Assert.Equal({"Error", "Error", "Error", "Error"}, errors)
-        Assert.Equal({True, True, True, True, False}, refused)
+        Assert.Equal({"Error", "Error", "Error", "Error", "Error"}, errors)
+        Assert.Equal({False, True, True, True, True, True, False}, refused)
         Assert.Equal("Good_1", group.ObjectName)
         Assert.True(stayedOpen)
         Assert.Equal({"Mem1"}, Page.Members(group))
@@ -79,6 +86,9 @@ Public Class WindowTests
         Dim sheet As TabPage = Page.ShowTab(group)
         Dim list As LMCheckedListBox = UI.Find(Of LMCheckedListBox)(sheet, "lbElements")
         Assert.Equal({"Mem1", "Free1"}, UI.Rows(list))
+        Dim answering As Timer = UI.Answer("Error", "OK")
+        Assert.True(CType(sheet.Controls(0), TabGroup).ValidateChildren())
+        answering.Dispose()
         Assert.Empty(kernel.UndoSteps)
 
         list.SetItemCheckState(UI.Row(list, "Free1"), CheckState.Checked)
@@ -89,6 +99,14 @@ Public Class WindowTests
         UI.Find(Of CheckBox)(sheet, "chkDisplayAppear").Checked = True
         Assert.Equal(2, kernel.UndoSteps.Count)
         Assert.True(group.m_objectwrp.IsInitialyVisible)
+
+        UI.Find(Of RadioButton)(sheet, "RadioShowAll").Checked = True
+        UI.Answer("Warning", "No")
+        list.SetItemCheckState(UI.Row(list, "Other1  (G2)"), CheckState.Checked)
+        Application.DoEvents()
+        Assert.Equal(2, kernel.UndoSteps.Count)
+        Assert.Equal({"Free1", "Mem1"}, Page.Members(group))
+        Assert.Equal({"Mem1", "Free1"}, Enumerable.Range(0, list.CheckedItemsCount).Select(Function(i) list.GetCheckedItem(i)))
         sheet.FindForm().Dispose()
     End Sub
 
