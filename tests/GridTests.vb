@@ -104,7 +104,7 @@ Public Class GridTests
         UI.Find(Of RadioButton)(sheet, "RadioShowNotUse").Checked = True
         answering.Dispose()
         Assert.Equal({"Warning"}, asked)
-        Assert.Equal({"Other1", "Mem1"}, Enumerable.Range(0, list.CheckedItemsCount).Select(Function(i) list.GetCheckedItem(i)))
+        Assert.Equal({"Other1", "Mem1"}, UI.Checked(list))
         sheet.FindForm().Dispose()
     End Sub
 

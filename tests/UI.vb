@@ -59,6 +59,10 @@ Public Module UI
         Return Enumerable.Range(0, list.Items.Count).Select(Function(i) list.GetNameItem(i)).ToArray()
     End Function
 
+    Public Function Checked(ByVal list As LMWebCreatorKernelRes9.LMCheckedListBox) As String()
+        Return Enumerable.Range(0, list.CheckedItemsCount).Select(Function(i) list.GetCheckedItem(i)).ToArray()
+    End Function
+
     Public Function Row(ByVal list As LMWebCreatorKernelRes9.LMCheckedListBox, ByVal name As String) As Integer
         Return Array.IndexOf(Rows(list), name)
     End Function

@@ -106,7 +106,7 @@ Public Class WindowTests
         Application.DoEvents()
         Assert.Equal(2, kernel.UndoSteps.Count)
         Assert.Equal({"Free1", "Mem1"}, Page.Members(group))
-        Assert.Equal({"Mem1", "Free1"}, Enumerable.Range(0, list.CheckedItemsCount).Select(Function(i) list.GetCheckedItem(i)))
+        Assert.Equal({"Mem1", "Free1"}, UI.Checked(list))
         sheet.FindForm().Dispose()
     End Sub
 
