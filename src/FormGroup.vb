@@ -65,7 +65,7 @@ Public Class FormGroup
 
         ' get object names propertie of the list box
         If lbElements.Items.Count > 0 Then
-            Dim hasGroupTreatment As Boolean = False
+            Dim fromOtherGroup As Boolean = False
 
             ' get object names of the list box
             m_ListSelectedNames = Nothing
@@ -81,19 +81,19 @@ Public Class FormGroup
                     ' Strips the "  (group)" suffix; a hit means an element is being taken from
                     ' another group.
                     tmpName = tmpName.Substring(0, tmpName.IndexOf("  ("))
-                    hasGroupTreatment = True
+                    fromOtherGroup = True
                 End If
                 m_ListSelectedNames(ii) = tmpName
             Next
 
 
             ' list alert selection
-            If hasGroupTreatment And warnOtherGroup Then
+            If fromOtherGroup And warnOtherGroup Then
                 ' Only the OK path asks; switching views passes False and never prompts.
-                Dim foret As Int32 = MsgBox(m_ResMan.GetString("RES_OBJ_FROM_OTHER_GROUP"), MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo, m_ResMan.GetString("RES_WARNING"))
+                Dim result As Int32 = MsgBox(m_ResMan.GetString("RES_OBJ_FROM_OTHER_GROUP"), MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo, m_ResMan.GetString("RES_WARNING"))
 
                 ' NO
-                If foret = MsgBoxResult.No Then
+                If result = MsgBoxResult.No Then
                     ' False keeps the dialog open, and ButOk_Click skips GroupSetListObjects.
                     Return False
                 End If
@@ -206,19 +206,19 @@ Public Class FormGroup
 
         Dim info As String
         ' Bitmaps are two pixels smaller than a list row.
-        Dim datH As Int32 = lbElements.ItemHeight - 2
-        Dim index() As Integer
-        Dim pidx() As Integer
+        Dim bitmapSize As Int32 = lbElements.ItemHeight - 2
+        Dim listID() As Integer
+        Dim listTypes() As Integer
         Dim idx As Object
         Dim objliste() As String
-        Dim objliste2() As String
+        Dim groupnames() As String
         Dim mObjWrap As CLMObject
 
 
         ' get list of objects
-        m_kernel.GetListObjectNameFull(objliste, index, pidx, m_hbitmaps, datH, datH)
+        m_kernel.GetListObjectNameFull(objliste, listID, listTypes, m_hbitmaps, bitmapSize, bitmapSize)
 
-        m_objwrp.GroupGetListObjects(objliste2)
+        m_objwrp.GroupGetListObjects(groupnames)
 
         lbElements.BeginUpdate()
         ' Runs downwards and stops at 1, so entry 0 is never listed.

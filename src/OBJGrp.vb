@@ -108,14 +108,14 @@ Public Class OBJGrp
 
     Public Overrides Function Modify() As Boolean
         Dim fg As FormGroup = New FormGroup(Me, m_objectwrp)
-        Dim error_dlg As Boolean = False
+        Dim accepted As Boolean = False
         ' Returns True only when the dialog closes with OK. The form is disposed either way.
         If fg.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            error_dlg = True
+            accepted = True
         End If
         fg.Dispose()
         fg = Nothing
-        Return error_dlg
+        Return accepted
     End Function
 
     Public Overrides Sub Draw(ByVal graf As Graphics, ByVal xi As Integer, ByVal yi As Integer, ByVal wi As Integer, ByVal hi As Integer)

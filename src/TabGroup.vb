@@ -138,8 +138,8 @@ Public Class TabGroup
 
     Public Sub RefreshElementList(ByVal showAll As Boolean)
 
-        Dim lParam As Integer()
-        Dim hw As Integer()
+        Dim listID As Integer()
+        Dim listTypes As Integer()
         Dim h As Integer
 
         Dim objstr As String
@@ -155,7 +155,7 @@ Public Class TabGroup
 
         'fill the bitmap handles
         h = lbElements.ItemHeight - 2
-        m_kernel.GetListObjectNameFull(objectnames, lParam, hw, m_hbitmaps, h, h)
+        m_kernel.GetListObjectNameFull(objectnames, listID, listTypes, m_hbitmaps, h, h)
 
         'fill the list objectnames
         m_objwrp.GroupGetListObjects(groupnames)
