@@ -209,7 +209,7 @@ Public Class FormGroup
         Dim bitmapSize As Int32 = lbElements.ItemHeight - 2
         Dim listID() As Integer
         Dim listTypes() As Integer
-        Dim idx As Object
+        Dim idx As Integer
         Dim objliste() As String
         Dim groupnames() As String
         Dim mObjWrap As CLMObject
@@ -258,10 +258,9 @@ Public Class FormGroup
             For i = 0 To UBound(list)
                 For j = 0 To lbElements.Items.Count - 1
                     Dim tmpName As String = lbElements.GetNameItem(j)
-                    Dim tmpName2 As String = list(i)
                     ' quick decode
                     If tmpName.IndexOf("  (") <> -1 And (tmpName.EndsWith(")")) Then tmpName = tmpName.Substring(0, tmpName.IndexOf("  ("))
-                    If tmpName2 = tmpName Then lbElements.SetItemChecked(j, True)
+                    If list(i) = tmpName Then lbElements.SetItemChecked(j, True)
                 Next
             Next
         End If

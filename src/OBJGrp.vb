@@ -87,12 +87,10 @@ Public Class OBJGrp
 
     Public Overrides Function Load(ByVal fio As KernFileIO.KernFileIO) As Boolean
         Dim str As String
-        Dim b As Boolean
         fio.LoadStringW(str)
         ' Save writes "1" or "0", which CBool reads back as True or False. A string that CBool
         ' cannot convert throws.
-        b = CBool(str)
-        m_objectwrp.IsGroupOpen = b
+        m_objectwrp.IsGroupOpen = CBool(str)
         Return True
     End Function
 
@@ -147,7 +145,6 @@ Public Class OBJGrp
         Dim obj As CLMObject
         Dim obj_man As CLMManageObject
         Dim j As Integer
-        Dim classname As String
 
         m_kernel.GetListObjectName(listobj)
         ' With no list, only the empty objlist line has been written and False is returned.
@@ -163,8 +160,7 @@ Public Class OBJGrp
             If obj.GroupName <> userid Then Continue For
             obj_man = m_kernelmanage.GetManageObjectFromName(m_kernel, listobj(i))
             If obj_man IsNot Nothing Then
-                classname = obj_man.GetType().Name
-                If classname = "LMForm" Then Continue For
+                If obj_man.GetType().Name = "LMForm" Then Continue For
             End If
             ' j counts only written entries, so the script array has no gaps. Two members give
             ' objlist[0] and objlist[1].

@@ -49,14 +49,11 @@ Public Class TabGroup
     Public Sub Init()
 
         ' Runs once; later calls keep the user's edits.
-        If (m_blnInitDone) = True Then
+        If m_blnInitDone Then
             Exit Sub
         End If
 
-        Dim obj As CLMObject
-
-        obj = m_objwrp
-        obj.GetKernel(m_kernel)
+        m_objwrp.GetKernel(m_kernel)
 
         ' m_blnInitDone is still False here, so check changes made while filling push no undo
         ' steps and write nothing back.
@@ -199,7 +196,7 @@ Public Class TabGroup
 
         Dim i As Integer, j As Integer
 
-        Dim s As String, s2 As String
+        Dim s As String
 
         lbElements.BeginUpdate()
 
@@ -210,12 +207,11 @@ Public Class TabGroup
 
                     s = lbElements.GetNameItem(i)
 
-                    s2 = list(j)
                     ' Strip the group suffix so the name compares with the bare names in the list.
                     If s.IndexOf("  (") <> -1 And s.EndsWith(")") Then
                         s = s.Substring(0, s.IndexOf("  ("))
                     End If
-                    If s2 = s Then
+                    If list(j) = s Then
                         lbElements.SetItemChecked(i, True)
                     End If
 
@@ -231,7 +227,7 @@ Public Class TabGroup
     Private Sub chkDisplayAppear_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkDisplayAppear.CheckedChanged
 
         'If the class is not initialized fully then leave
-        If (m_blnInitDone) = False Then
+        If Not m_blnInitDone Then
             Exit Sub
         End If
 
@@ -246,7 +242,7 @@ Public Class TabGroup
         'sutable actions when the selection changed
         'If the class is not initialized fully then leave
 
-        If (m_blnInitDone) = False Then
+        If Not m_blnInitDone Then
             Exit Sub
         End If
 
@@ -289,12 +285,12 @@ Public Class TabGroup
                     Case MsgBoxResult.No
                         ' m_ListSelectedNames already holds the new selection here;
                         ' ElementsCheckChanged reads the stored members back.
-                        SaveObjectList = (False) : Exit Function
+                        Return False
                 End Select
             End If
 
         End If
-        SaveObjectList = (True)
+        Return True
 
     End Function
 

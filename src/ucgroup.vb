@@ -131,10 +131,9 @@ Public Class UCGroup
         For i As Integer = 0 To UBound(list)
             For k As Integer = 0 To lbElements.Items.Count - 1
                 Dim strElement As String = lbElements.GetNameItem(k)
-                Dim strToCompare As String = list(i)
                 ' The tag is stripped so the stored bare names match tagged rows.
                 If strElement.IndexOf("  (") <> -1 And strElement.EndsWith(")") Then strElement = strElement.Substring(0, strElement.IndexOf("  ("))
-                If strToCompare = strElement Then
+                If list(i) = strElement Then
                     lbElements.SetItemChecked(k, True)
                 End If
             Next
