@@ -164,7 +164,7 @@ Public Class FormGroup
         ElseIf Not vbh.IsObjectNameValid(m_kernel, txtName.Text) Then
             MsgBox(m_ResMan.GetString("RES_BAD_JAVASCRIPT_NAME"), MsgBoxStyle.Exclamation, m_ResMan.GetString("RES_ERROR"))
             e.Cancel = True
-        ElseIf txtName.Text <> m_objwrp.objectname And (m_kernel.IsObjectNameExist(txtName.Text) = -1 Or txtName.Text = "Page") Then
+        ElseIf txtName.Text <> m_objwrp.objectname And (m_kernel.IsObjectNameExist(txtName.Text) = True Or txtName.Text = "Page") Then
             MsgBox(m_ResMan.GetString("RES_BAD_NAME_EXISTS"), MsgBoxStyle.Exclamation, m_ResMan.GetString("RES_ERROR"))
             e.Cancel = True
         Else
