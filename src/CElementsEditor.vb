@@ -19,7 +19,7 @@ Public Class CElementsEditor
 
     Public Overrides Function EditValue(ByVal context As System.ComponentModel.ITypeDescriptorContext, ByVal provider As System.IServiceProvider, ByVal value As Object) As Object
         Dim service As System.Windows.Forms.Design.IWindowsFormsEditorService = CType(provider.GetService(GetType(System.Windows.Forms.Design.IWindowsFormsEditorService)), System.Windows.Forms.Design.IWindowsFormsEditorService)
-        ' The instance must be a GroupPropertyClass, or the cast two lines below throws.
+        ' The instance must be a GroupPropertyClass, or the cast in the UCGroup line below throws.
         Dim propertyClass As ClassBasePropertiesObject = CType(context.Instance, ClassBasePropertiesObject)
         Dim listobj As String()
 
